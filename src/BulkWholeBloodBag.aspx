@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="BulkWholeBloodBag.aspx.vb" Inherits="BloodBank_BulkWholeBloodBag" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BulkWholeBloodBag.aspx.vb" Inherits="BloodBank_BulkWholeBloodBag" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -108,6 +108,7 @@ width:100%;
     }
     </style>
           <script src="../jqueryui/js/jquery-1.10.2.js" type="text/javascript"></script>
+<script src="../js/jquery.dataTables.js" type="text/javascript"></script>
 <script src="../js/Validations.js?v=11.01" type="text/javascript"></script>
     <script type="text/javascript">
         function CloseSearch() {
@@ -156,7 +157,7 @@ width:100%;
             $('#txtWholeBloodBagNoSearch').keyup(function () {
 
                 var grid = $("#grdCampDetails").dataTable();
-                grid.fnFilter($("#txtWholeBloodBagNoSearch").val(), 4);
+                grid.fnFilter($("#txtWholeBloodBagNoSearch").val(), 2);
             });
 
             $('#txtBloodGroupSearch').keyup(function () {
@@ -172,15 +173,15 @@ width:100%;
             });
             $("#txtComponentSearch").keyup(function () {
                 var grid = $("#grdCampDetails").dataTable();
-                grid.fnFilter($("#txtComponentSearch").val(), 6);
+                grid.fnFilter($("#txtComponentSearch").val(), 3);
             });
             $("#txtComponentBloodBagNoSearch").keyup(function () {
                 var grid = $("#grdCampDetails").dataTable();
-                grid.fnFilter($("#txtComponentBloodBagNoSearch").val(), 5);
+                grid.fnFilter($("#txtComponentBloodBagNoSearch").val(), 4);
             });
             $("#txtProcessedBySearch").keyup(function () {
                 var grid = $("#grdCampDetails").dataTable();
-                grid.fnFilter($("#txtProcessedBySearch").val(), 8);
+                grid.fnFilter($("#txtProcessedBySearch").val(), 9);
             });
             $("#txtBleedCodeSearch").keyup(function () {
                 var grid = $("#grdCampDetails").dataTable();
@@ -216,7 +217,7 @@ width:100%;
 
                        <br />
 
-            <asp:UpdatePanel ID="UPDpanel" runat="server" style="width: 100%; height: 100%; box-sizing:border-box;">
+            <asp:UpdatePanel ID="UPDpanel" runat="server">
                 <ContentTemplate>
                 <div>
                                 <div id="PRLeftDiv" runat="server">

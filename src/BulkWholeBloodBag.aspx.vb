@@ -105,6 +105,11 @@ Partial Class BloodBank_BulkWholeBloodBag
             objException.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name) & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
+    Protected Sub grdCampDetails_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdCampDetails.PreRender
+        ' DataTables needs the header row in a thead; the pager row goes to the tfoot.
+        If grdCampDetails.HeaderRow IsNot Nothing Then grdCampDetails.HeaderRow.TableSection = TableRowSection.TableHeader
+        If grdCampDetails.BottomPagerRow IsNot Nothing Then grdCampDetails.BottomPagerRow.TableSection = TableRowSection.TableFooter
+    End Sub
     Protected Sub grdCampDetails_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles grdCampDetails.RowCommand
         Try
             ' Val yields 0 for non-numeric text, so an EditItem command whose argument is not a
