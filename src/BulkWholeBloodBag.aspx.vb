@@ -6,6 +6,8 @@ Imports System.Web.UI.WebControls
 
 Partial Class BloodBank_BulkWholeBloodBag
     Inherits System.Web.UI.Page
+    ' Set when RTNgridData fails, so a search shows that error and not the no-data warning.
+    Private gridDataFailed As Boolean
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
             InitializeContents()
@@ -48,6 +50,8 @@ Partial Class BloodBank_BulkWholeBloodBag
         Catch ex As Exception
             Dim objException As New GenFunction()
             objException.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name) & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            LBLnodataApproved.Visible = False
+            RunScript("ShowError('Error','Blood bags could not be loaded ');", True)
         End Try
     End Sub
     Sub InitializeContents()
@@ -138,7 +142,7 @@ Partial Class BloodBank_BulkWholeBloodBag
         grdCampDetails.DataSource = RTNgridData()
         grdCampDetails.DataBind()
 
-        If grdCampDetails.Rows.Count() <= 0 Then
+        If grdCampDetails.Rows.Count() <= 0 AndAlso Not gridDataFailed Then
             ' This script is not wrapped in document.ready, so it runs when the block is reached.
             RunScript("ShowError('Warning','No data exists ');", False)
         End If
@@ -173,7 +177,7 @@ Partial Class BloodBank_BulkWholeBloodBag
             Dim objBB As New BloodBankBLL
             dt = objBB.GetWholeBloodSeperatedComponents(processcode, bleedcode, bloodgroup, wholebloodbag, component, componentbloodbag, processedby, Trim(Session("HoCode")))
             ' No rows gives Nothing, not an empty table, and binding Nothing leaves the grid with
-            ' zero rows. Errors also return Nothing after logging.
+            ' zero rows. Errors also return Nothing, after logging and showing the error.
             If dt.Rows.Count > 0 Then
                 Return dt
             Else
@@ -182,6 +186,8 @@ Partial Class BloodBank_BulkWholeBloodBag
         Catch ex As Exception
             Dim objException As New GenFunction()
             objException.AddToLogFile(("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name) & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            gridDataFailed = True
+            RunScript("ShowError('Error','Separated components could not be loaded ');", False)
             Return Nothing
         End Try
     End Function

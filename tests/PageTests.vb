@@ -118,13 +118,20 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub ABrokenDatabaseIsLoggedWithTheMethodThatFailed()
-        Site.Sql("ALTER TABLE WholeBloodBagStock RENAME TO WholeBloodBagStockMissing")
+    Public Sub ABrokenDatabaseIsLoggedWithTheMethodThatFailedAndShownAsAnError()
+        Dim page As String = Site.Get(Browser)
+        Dim opened, searched As String
+        Site.Sql("ALTER TABLE WholeBloodBagStock RENAME TO WholeBloodBagStockMissing; ALTER TABLE SeparatedComponent RENAME TO SeparatedComponentMissing")
         Try
-            Site.Get(Site.NewBrowser())
+            opened = Site.Get(Site.NewBrowser())
+            searched = Site.PostBack(Browser, page, "btnSearch", "Search")
         Finally
-            Site.Sql("ALTER TABLE WholeBloodBagStockMissing RENAME TO WholeBloodBagStock")
+            Site.Sql("ALTER TABLE WholeBloodBagStockMissing RENAME TO WholeBloodBagStock; ALTER TABLE SeparatedComponentMissing RENAME TO SeparatedComponent")
         End Try
         Assert.Contains("Method : InitializeRPTcontainerApproved", IO.File.ReadAllText(IO.Path.Combine(Site.DataFolder, "ErrorLog.txt")))
+        Assert.Contains("ShowError('Error'", opened)
+        Assert.DoesNotContain("No Blood Bags Available for Component Seperation", opened)
+        Assert.Contains("ShowError('Error'", searched)
+        Assert.DoesNotContain("No data exists", searched)
     End Sub
 End Class
