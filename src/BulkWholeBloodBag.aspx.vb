@@ -28,8 +28,7 @@ Partial Class BloodBank_BulkWholeBloodBag
     Public Sub InitializeRPTcontainerApproved()
         Try
             Dim objBB As New BloodBankBLL
-            Dim dt As New DataTable
-            dt = objBB.RetrieveBulkWholeBlood(False, Trim(Session("HoCode")))
+            Dim dt As DataTable = objBB.RetrieveBulkWholeBlood(False, Trim(Session("HoCode")))
             If dt.Rows.Count > 0 Then
                 ' The serial column is inserted as the first column and numbered in the order the
                 ' rows come back, so three rows get 1, 2 and 3.
@@ -101,7 +100,6 @@ Partial Class BloodBank_BulkWholeBloodBag
             ' The page index must be set before rebinding. The data is queried again with the
             ' current search boxes, so paging keeps the active filter.
             grdCampDetails.PageIndex = e.NewPageIndex
-            Dim objBB As New BloodBankBLL
             grdCampDetails.DataSource = RTNgridData()
             grdCampDetails.DataBind()
         Catch ex As Exception
@@ -119,10 +117,9 @@ Partial Class BloodBank_BulkWholeBloodBag
             ' Val yields 0 for non-numeric text, so an EditItem command whose argument is not a
             ' positive number does nothing.
             If (e.CommandName = "EditItem") AndAlso (Val(e.CommandArgument) > 0) Then
-                Dim Grow As GridViewRow = CType(CType(e.CommandSource, Control).NamingContainer, GridViewRow)
-                Dim Rowindex As Integer = Grow.RowIndex
+                Dim gridRow As GridViewRow = CType(CType(e.CommandSource, Control).NamingContainer, GridViewRow)
                 'LoadEditTargetPage
-                RunScript("LoadEditTargetPage('" & Val(e.CommandArgument) & "', '" & Grow.Cells(2).Text.Trim() & "')", True)
+                RunScript("LoadEditTargetPage('" & Val(e.CommandArgument) & "', '" & gridRow.Cells(2).Text.Trim() & "')", True)
 
                 RunScript("$('#LiOne').removeClass('active');$('#LiTwo').addClass('active');", True)
                 RunScript("$('#tab_5_contents').removeClass('tab_contents_active');$('#tab_grid_contents').addClass('tab_contents_active');", True)
@@ -162,7 +159,6 @@ Partial Class BloodBank_BulkWholeBloodBag
             Dim processedby As String = ""
 
 
-            Dim dt As New DataTable
             ' A blank box leaves its filter as an empty string, which is the same value the first
             ' load passes for every filter.
             If txtProcessCodeSearch.Value.Length > 0 Then processcode = txtProcessCodeSearch.Value
@@ -175,7 +171,7 @@ Partial Class BloodBank_BulkWholeBloodBag
 
 
             Dim objBB As New BloodBankBLL
-            dt = objBB.GetWholeBloodSeperatedComponents(processcode, bleedcode, bloodgroup, wholebloodbag, component, componentbloodbag, processedby, Trim(Session("HoCode")))
+            Dim dt As DataTable = objBB.GetWholeBloodSeperatedComponents(processcode, bleedcode, bloodgroup, wholebloodbag, component, componentbloodbag, processedby, Trim(Session("HoCode")))
             ' No rows gives Nothing, not an empty table, and binding Nothing leaves the grid with
             ' zero rows. Errors also return Nothing, after logging and showing the error.
             If dt.Rows.Count > 0 Then
